@@ -331,5 +331,40 @@ Partial Public Class TrimmerConnectionDouble
 
     End Function
 
+    ''' <summary>
+    ''' The checks of secondary 2 beyond Validations, which looks at secondary 1's name only: for
+    ''' cold-rolled mains its section family must be the main member's, and it must meet the main
+    ''' member from the side opposite secondary 1.
+    ''' </summary>
+    Public Function validation2(ByVal MainMember As StraightBeam,
+                                ByVal SecondaryMember1 As StraightBeam,
+                                ByVal SecondaryMember2 As StraightBeam,
+                                Optional ByRef ErrorString As String = "",
+                                Optional ByRef ErrorMsgBoxCaption As String = "") As Boolean
+
+        If HotRolledExist = False AndAlso SecMember2Name.Substring(1, 3) <> MainMemberName.Substring(1, 3) Then
+            ErrorMsgBoxCaption = DatabaseUtilities.GetGUIString(91017)
+            ErrorString = DatabaseUtilities.GetGUIString(91031)
+            Return False
+        End If
+
+        ' The outer frames' Z axes point out of each secondary's end toward the main member. From
+        ' opposite sides they cancel, so their sum lies in the plane normal to the first one.
+        Dim End1, End2 As eBeamEnd
+        Dim CS3d1 As CS3d = SecondaryMember1.GetOuterCS(MainMember, End1)
+        Dim CS3d2 As CS3d = SecondaryMember2.GetOuterCS(MainMember, End2)
+        Dim SumOfZ As Point3d = CS3d1.Origin
+        Dim plnAcross As New planeClass
+        plnAcross.CreateFromPointAndNormal(SumOfZ, CS3d1.ZAxis)
+        SumOfZ.Add(CS3d1.ZAxis)
+        SumOfZ.Add(CS3d2.ZAxis)
+        If plnAcross.PointIsOnPlaneTol(SumOfZ, 0.001) = False Then
+            ErrorMsgBoxCaption = DatabaseUtilities.GetGUIString(91017)
+            ErrorString = DatabaseUtilities.GetGUIString(91020)
+            Return False
+        End If
+        Return True
+
+    End Function
 
 End Class

@@ -1094,4 +1094,12 @@ Partial Public Class TrimmerConnectionDouble
         CleatMatch.CltGuageLineFlang = CleatFlangGuageSv
     End Sub
 
+    ''' <summary>
+    ''' Cuts a Length x Width rectangle out of the beam at the end given, placed by the frame, and
+    ''' adds the cut to the created objects.
+    ''' </summary>
+    Private Sub CreateContour(Beam As StraightBeam, Length As Double, Width As Double, ContourCS As CS3d, BeamEnd As eBeamEnd)
+        m_ResultObjects.Add(Beam.addBeamContour(BeamEnd, Length, Width, ContourCS))
+    End Sub
+
 End Class
