@@ -26,6 +26,7 @@ Partial Public Class TrimmerConnectionDouble
         Dim CleatSec As String
         Dim SwapCleatOrientation As Boolean
         Dim ShearPlateBackMark As Double
+        Dim WCPExist As Boolean = If(SEL = "ONE", WCPExist1, WCPExist2)
         If SEL = "ONE" Then
             ClassName = TrimmerCleatClass
             CleatSec = TrimmerCleatSize
@@ -62,7 +63,7 @@ Partial Public Class TrimmerConnectionDouble
 
         Dim TempVariable As Double
         ' RCR always turns off the countersunk option, whatever UseCSKBoltSec says.
-        Dim UseLHS As Boolean = UseCSKBoltSec
+        Dim UseLHS As Boolean = If(SEL = "ONE", UseCSKBoltSec, UseCSKBoltSec2)
         If UseRCR = True Then UseLHS = False
         ' WebToBeam points along the member toward the connected end and starts from the
         ' opposite end's section centre.
@@ -270,7 +271,7 @@ Partial Public Class TrimmerConnectionDouble
         End If
 
         ' Packing is made only when there is no formed end and countersunk bolts are in use.
-        If WCPExist1 = False AndAlso UseLHS Then
+        If WCPExist = False AndAlso UseLHS Then
 
             ' ULT sections with no matched pack only shift the cleat by the pack thickness,
             ' and no packing object is created.
@@ -458,7 +459,7 @@ Partial Public Class TrimmerConnectionDouble
         Dim PointOnFlange As Point3d
         PointOnFlange = New Point3d()
         PointOnFlange.setFrom(Pnt)
-        If WCPExist1 = True Then
+        If WCPExist = True Then
             Dim Pnt4 As Point3d = New Point3d()
             Dim orignWeb As Point3d = New Point3d()
             Dim CSFormedEnd As CS3d = New CS3d()
@@ -840,7 +841,7 @@ Partial Public Class TrimmerConnectionDouble
         ' the matched end distance from the flange bolt line, "EnddistNonStd" uses the entered
         ' end distance, and "Clearance" backs off from the main member by the clearance. Any
         ' other value leaves the plane at the main-member hit point.
-        If WCPExist1 = False Then
+        If WCPExist = False Then
             Dim FlangeVect As Vector3d = New Vector3d()
             FlangeVect.setFrom(SecCs.XAxis)
             FlangeVect.Normalize()
@@ -943,7 +944,7 @@ Partial Public Class TrimmerConnectionDouble
                 Dim BoltTypeSec As String
                 ' The secondary bolts are countersunk only when packing is possible, that is
                 ' with no formed end.
-                If UseLHS = True And WCPExist1 = False Then BoltTypeSec = "CSK" Else BoltTypeSec = BoltType
+                If UseLHS = True And WCPExist = False Then BoltTypeSec = "CSK" Else BoltTypeSec = BoltType
                 If SecondaryMember.CrossSectionMirrored = True Then CS3dBolt.RotateCSAroundY(PI)
                 If tempEnd <> eBeamEnd.eBeamEnd_1 Then
                     CS3dBolt.RotateCSAroundY(PI)
@@ -1026,7 +1027,7 @@ Partial Public Class TrimmerConnectionDouble
         ' the whole array. So "ONE" must run before "TWO", or the main bolt will not join the
         ' first cleat.
         If SEL = "ONE" Then
-            If WCPExist1 = True Then BoltsArray.Add(Cleat1) Else BoltsArray.Add(Cleat)
+            If WCPExist = True Then BoltsArray.Add(Cleat1) Else BoltsArray.Add(Cleat)
         End If
 
         If SEL = "TWO" Then
@@ -1048,7 +1049,7 @@ Partial Public Class TrimmerConnectionDouble
 
                 ' The bolt X offset is flange gauge plus web thickness, plus pack thickness
                 ' when packed, plus any second-member move. For example, 55 + 8 + 6 + 0 = 69.
-                If UseLHS = True And WCPExist1 = False Then VectOnWeb2.Create(CleatMatch.CltGuageLineFlang + CleatMatch.SecMemThick + TempVariable + (FixingBoltDistance), (-CleatMatch.GaugeLineWeb2 + ((CleatMatch.GaugeLineWeb2 - CleatMatch.GaugeLineWeb1) / 2)), 0.0) Else VectOnWeb2.Create(CleatMatch.CltGuageLineFlang + CleatMatch.SecMemThick + (FixingBoltDistance), (-CleatMatch.GaugeLineWeb2 + ((CleatMatch.GaugeLineWeb2 - CleatMatch.GaugeLineWeb1) / 2)), 0.0)
+                If UseLHS = True And WCPExist = False Then VectOnWeb2.Create(CleatMatch.CltGuageLineFlang + CleatMatch.SecMemThick + TempVariable + (FixingBoltDistance), (-CleatMatch.GaugeLineWeb2 + ((CleatMatch.GaugeLineWeb2 - CleatMatch.GaugeLineWeb1) / 2)), 0.0) Else VectOnWeb2.Create(CleatMatch.CltGuageLineFlang + CleatMatch.SecMemThick + (FixingBoltDistance), (-CleatMatch.GaugeLineWeb2 + ((CleatMatch.GaugeLineWeb2 - CleatMatch.GaugeLineWeb1) / 2)), 0.0)
                 CS3dCleat.TranslateCS(VectOnWeb2)
                 If SwapCleatSide = True Then
                     ' Swapping the side moves the bolts back by twice the flange gauge plus
@@ -1083,7 +1084,7 @@ Partial Public Class TrimmerConnectionDouble
                 Bolt2.SetHoleTolerance(2, True)
                 BoltsArray.Add(MainMember)
 
-                If WCPExist1 = True Then BoltsArray.Add(Cleat1) Else BoltsArray.Add(Cleat)
+                If WCPExist = True Then BoltsArray.Add(Cleat1) Else BoltsArray.Add(Cleat)
 
                 Bolt2.Connect(BoltsArray, 0)
                 m_ResultObjects.Add(Bolt2)

@@ -189,8 +189,9 @@ Namespace DSCGEOMCOMLib
         End Sub
 
         ''' <summary>
-        ''' Where the line, run along its direction, enters the box of the beam's section over its
-        ''' length. Hit is left as it was when the line misses the box.
+        ''' Where the line, coming from its point, enters the box of the beam's section over its
+        ''' length: of the two faces it crosses, the one nearer the point. Hit is left as it was when
+        ''' the line misses the box.
         ''' </summary>
         Public Function IntersectWithBeam(Beam As StraightBeam, ByRef Hit As Point3d, Index As Integer, Extend1 As Boolean, Extend2 As Boolean) As Boolean
             Dim cs As CS3d = Beam.getSysCSEnd
@@ -211,7 +212,8 @@ Namespace DSCGEOMCOMLib
                 End If
             Next
             If Enter > Leave Then Return False
-            Hit = Point3d.Copy(Vector3d.Make(Through.x + Enter * Direction.x, Through.y + Enter * Direction.y, Through.z + Enter * Direction.z))
+            Dim t As Double = If(Math.Abs(Enter) <= Math.Abs(Leave), Enter, Leave)
+            Hit = Point3d.Copy(Vector3d.Make(Through.x + t * Direction.x, Through.y + t * Direction.y, Through.z + t * Direction.z))
             Return True
         End Function
     End Class

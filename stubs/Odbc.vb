@@ -1,5 +1,5 @@
 ' Stands in for the host CAD program's database library (DSCODBCCOMLib): a table "AstorRules.X"
-' is the comma-separated file AstorRules/X.csv beside this assembly, a header line then rows.
+' is the comma-separated file AstorRules/X.csv in the program's folder, a header line then rows.
 Imports System.IO
 
 Namespace DSCODBCCOMLib
@@ -10,7 +10,7 @@ Namespace DSCODBCCOMLib
         Private Row As String()
 
         Public Sub SetCurrent(Table As String)
-            Dim Folder As String = Path.GetDirectoryName(GetType(OdbcTable).Assembly.Location)
+            Dim Folder As String = AppDomain.CurrentDomain.BaseDirectory
             Dim Lines() As String = File.ReadAllLines(Path.Combine(Folder, Path.Combine(Table.Split("."c))) & ".csv")
             Rows = Lines.Skip(1).Where(Function(Line) Line.Trim() <> "").Select(Function(Line) Line.Split(","c).Select(Function(Cell) Cell.Trim()).ToArray()).ToList()
             Criteria.Clear()

@@ -85,6 +85,8 @@ Namespace ASBaseLibrary
                 Show(Input)
                 If TypeOf Input Is CheckBox Then
                     AddHandler CType(Input, CheckBox).CheckedChanged, Sub(s, e) Properties(Input.Name).Value = CType(Input, CheckBox).Checked
+                ElseIf TypeOf Input Is ComboBox Then
+                    AddHandler CType(Input, ComboBox).SelectedIndexChanged, Sub(s, e) Properties(Input.Name).Value = Input.Text
                 Else
                     AddHandler Input.TextChanged, Sub(s, e) Properties(Input.Name).Value = Input.Text
                 End If
