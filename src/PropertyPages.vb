@@ -19,7 +19,7 @@ Friend Module PageLayout
     End Sub
 
     Private Sub Place(Page As UserControl, Input As Control, Caption As String)
-        Dim Top As Integer = 12 + Page.Controls.Count \ 2 * 28
+        Dim Top As Integer = 12 + (Page.Controls.Count \ 2) * 28
         Page.Controls.Add(New Label With {.Text = Caption, .Left = 12, .Top = Top + 3, .Width = 190})
         Input.SetBounds(210, Top, 150, 22)
         Page.Controls.Add(Input)
