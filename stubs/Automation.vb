@@ -212,9 +212,7 @@ Namespace AstSTEELAUTOMATIONLib
         End Function
 
         Public Function addBeamContour(AtEnd As eBeamEnd, Length As Double, Width As Double, At As CS3d) As BeamContour
-            Dim Frame As New CS3d
-            Frame.setFrom(At)
-            Return New BeamContour With {.Beam = Me, .AtEnd = AtEnd, .Length = Length, .Width = Width, .Frame = Frame}
+            Return New BeamContour With {.Beam = Me, .AtEnd = AtEnd, .Length = Length, .Width = Width, .Frame = At.Copy()}
         End Function
 
         Public Sub SetBeamRefAxis(Axis As eProfRefAxis)

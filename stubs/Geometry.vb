@@ -119,6 +119,13 @@ Namespace DSCGEOMCOMLib
             Origin = cs.Origin : XAxis = cs.XAxis : YAxis = cs.YAxis : ZAxis = cs.ZAxis
         End Sub
 
+        ''' <summary>A frame of its own with this one's origin and axes, for a created record to keep.</summary>
+        Friend Function Copy() As CS3d
+            Dim Kept As New CS3d
+            Kept.setFrom(Me)
+            Return Kept
+        End Function
+
         ' Each turn is right-handed about the frame's own axis through its origin.
         Public Sub RotateCSAroundX(Angle As Double)
             Turn(m_Y, m_Z, Angle)

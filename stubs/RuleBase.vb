@@ -130,15 +130,11 @@ Namespace ASBaseLibrary
         End Sub
 
         Public Function CreateStraightBeam(ClassName As String, SectionName As String, BeamRole As Role, Point1 As Point3d, Point2 As Point3d, Frame As CS3d) As StraightBeam
-            Dim Copy As New CS3d
-            Copy.setFrom(Frame)
-            Return New StraightBeam(New ProfType(ClassName, SectionName), Point1, Point2, Copy) With {.Role = BeamRole}
+            Return New StraightBeam(New ProfType(ClassName, SectionName), Point1, Point2, Frame.Copy()) With {.Role = BeamRole}
         End Function
 
         Public Function CreatePlateRectangular(PlateRole As Role, Length As Double, Width As Double, Thickness As Double, Frame As CS3d) As plate
-            Dim Copy As New CS3d
-            Copy.setFrom(Frame)
-            Return New plate With {.Role = PlateRole, .Length = Length, .Width = Width, .Thickness = Thickness, .Frame = Copy}
+            Return New plate With {.Role = PlateRole, .Length = Length, .Width = Width, .Thickness = Thickness, .Frame = Frame.Copy()}
         End Function
 
         ''' <summary>Columns x rows of bolts centred on the frame's origin, pitches along its X and Y.</summary>
@@ -153,9 +149,7 @@ Namespace ASBaseLibrary
         End Function
 
         Public Function CreateWeld(WeldRole As Role, WeldType As eWeldType, Thickness As Double, At As Point3d, Frame As CS3d) As Weld
-            Dim Copy As New CS3d
-            Copy.setFrom(Frame)
-            Return New Weld With {.Role = WeldRole, .WeldType = WeldType, .Thickness = Thickness, .Point = Point3d.Copy(At), .Frame = Copy}
+            Return New Weld With {.Role = WeldRole, .WeldType = WeldType, .Thickness = Thickness, .Point = Point3d.Copy(At), .Frame = Frame.Copy()}
         End Function
 
         Public Function CreateBoltHoleParameter() As BoltHoleDefinition
