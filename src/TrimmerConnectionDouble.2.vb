@@ -209,8 +209,9 @@ Partial Public Class TrimmerConnectionDouble
 
 
         Catch ex As Exception
-            ' Every failure ends as a CancelRuleException, including the validation cancels above,
-            ' which have already shown their message. The original exception is discarded.
+            ' Every failure ends as a CancelRuleException. The validation cancels above have
+            ' already shown their message; any other failure shows its own.
+            If Not TypeOf ex Is CancelRuleException Then ThisJoint.DisplayStringMessage(ex.Message, False)
             Throw New CancelRuleException
 
         End Try
@@ -260,10 +261,10 @@ Partial Public Class TrimmerConnectionDouble
             Return False
         Else
             If HotRolledExist = False Then
-                ' This compares characters 1 to 3 of the SecMember1Name and MainMemberName fields
-                ' rather than the parameter, so both fields must be set before calling. Names
-                ' shorter than four characters throw here.
-                If SecMember1Name.Substring(1, 3) <> MainMemberName.Substring(1, 3) Then
+                ' This compares characters 1 to 3 of the secondary's name and the MainMemberName
+                ' field, so that field must be set before calling. Names shorter than four
+                ' characters throw here.
+                If SecondaryMemberName.Substring(1, 3) <> MainMemberName.Substring(1, 3) Then
                     ErrorMsgBoxCaption = DatabaseUtilities.GetGUIString(91017)
                     ErrorString = DatabaseUtilities.GetGUIString(91031)
                     Return False
@@ -332,21 +333,14 @@ Partial Public Class TrimmerConnectionDouble
     End Function
 
     ''' <summary>
-    ''' The checks of secondary 2 beyond Validations, which looks at secondary 1's name only: for
-    ''' cold-rolled mains its section family must be the main member's, and it must meet the main
-    ''' member from the side opposite secondary 1.
+    ''' The check of secondary 2 beyond Validations: it must meet the main member from the side
+    ''' opposite secondary 1.
     ''' </summary>
     Public Function validation2(ByVal MainMember As StraightBeam,
                                 ByVal SecondaryMember1 As StraightBeam,
                                 ByVal SecondaryMember2 As StraightBeam,
                                 Optional ByRef ErrorString As String = "",
                                 Optional ByRef ErrorMsgBoxCaption As String = "") As Boolean
-
-        If HotRolledExist = False AndAlso SecMember2Name.Substring(1, 3) <> MainMemberName.Substring(1, 3) Then
-            ErrorMsgBoxCaption = DatabaseUtilities.GetGUIString(91017)
-            ErrorString = DatabaseUtilities.GetGUIString(91031)
-            Return False
-        End If
 
         ' The outer frames' Z axes point out of each secondary's end toward the main member. From
         ' opposite sides they cancel, so their sum lies in the plane normal to the first one.

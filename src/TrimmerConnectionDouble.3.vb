@@ -159,18 +159,18 @@ Partial Public Class TrimmerConnectionDouble
         Call CleatMatch.getCleat(MainMember, SecondaryMember, ChkBot)
 
         TempVariable = CleatMatch.PPThickness
+        Dim CleatFlangGuageSv As Double
+        CleatFlangGuageSv = CleatMatch.CltGuageLineFlang
         ' AutoformOut reduces the flange gauge by the web thickness. It is restored at the end
         ' of the method.
         If AutoFormDirection = "AutoformOut" Then
             CleatMatch.CltGuageLineFlang = CleatMatch.CltGuageLineFlang - CleatMatch.SecMemThick
         End If
-        ' Only the two gauge lines are restored at the end of the method. Any change made to
-        ' CleatMatch here, or by the AutoformOut adjustment, must be undone there too, or
-        ' later readers of CleatMatch see the altered values.
+        ' Only the two gauge lines and the two end distances are restored at the end of the
+        ' method. Any change made to CleatMatch here, or by the AutoformOut adjustment, must be
+        ' undone there too, or later readers of CleatMatch see the altered values.
         Dim CleatWebGuageSv As Double
         CleatWebGuageSv = CleatMatch.CltGuageLineWeb
-        Dim CleatFlangGuageSv As Double
-        CleatFlangGuageSv = CleatMatch.CltGuageLineFlang
         Dim EndDistTP As Double
         Dim EndDistBP As Double
         EndDistTP = CleatMatch.EndDistTop
@@ -961,12 +961,12 @@ Partial Public Class TrimmerConnectionDouble
                 Dim BoltArrayOnSecBm As AstObjectsArr
                 BoltArrayOnSecBm = ThisJoint.CreateObjectsArray()
                 BoltArrayOnSecBm.Add(SecondaryMember)
-                If UseLHS = True And CleatMatch.PlateName <> "none" Then BoltArrayOnSecBm.Add(PPPlate2)
-                If UseLHS = True And CleatMatch.PlateName = "none" And UseUB = False Then BoltArrayOnSecBm.Add(PlateOnNS)
+                If UseLHS = True And WCPExist = False And CleatMatch.PlateName <> "none" Then BoltArrayOnSecBm.Add(PPPlate2)
+                If UseLHS = True And WCPExist = False And CleatMatch.PlateName = "none" And UseUB = False Then BoltArrayOnSecBm.Add(PlateOnNS)
                 BoltArrayOnSecBm.Add(Cleat)
                 Bolt.Connect(BoltArrayOnSecBm, 0)
                 m_ResultObjects.Add(Bolt)
-                If UseLHS = True And CleatMatch.PlateName <> "none" Then
+                If UseLHS = True And WCPExist = False And CleatMatch.PlateName <> "none" Then
                     Dim HoleDefn1 As BoltHoleDefinition
 
                     HoleDefn1 = ThisJoint.CreateBoltHoleParameter()
@@ -976,11 +976,11 @@ Partial Public Class TrimmerConnectionDouble
                     Bolt.ChangeHole(PPPlate2, HoleDefn1)
                 End If
 
-                If UseLHS = True And CleatMatch.PlateName = "none" And UseUB = False Then
+                If UseLHS = True And WCPExist = False And CleatMatch.PlateName = "none" And UseUB = False Then
                     Dim HoleDefn3 As BoltHoleDefinition
 
                     HoleDefn3 = ThisJoint.CreateBoltHoleParameter()
-                    HoleDefn3.HoleTolerance = HPlateHoleDia - 12
+                    HoleDefn3.HoleTolerance = HPlateHoleDia - CleatMatch.BoltFlangeDia
                     Bolt.ChangeHole(PlateOnNS, HoleDefn3)
                 End If
             Else
@@ -1093,6 +1093,8 @@ Partial Public Class TrimmerConnectionDouble
         End If
         CleatMatch.CltGuageLineWeb = CleatWebGuageSv
         CleatMatch.CltGuageLineFlang = CleatFlangGuageSv
+        CleatMatch.EndDistTop = EndDistTP
+        CleatMatch.EndDistBot = EndDistBP
     End Sub
 
     ''' <summary>

@@ -144,12 +144,22 @@ Public Class RuleTests
 
     <Fact>
     Public Sub CreateObjects_CountersunkBolts_RectangularPlateWhenTheRowHasNoPack()
-        Dim Made() As String = Build(Main, "beam; MET 17214; 172; 70; 1.4; 3000 -3000 15; 3000 -35 15; False",
+        Dim Rule As TrimmerConnectionDouble = Selected("", Main, "beam; MET 17214; 172; 70; 1.4; 3000 -3000 15; 3000 -35 15; False",
                                      "beam; MET 17214; 172; 70; 1.4; 3000 35 15; 3000 3000 15; False", "UseCSKBoltSec=True",
-                                     "HPlateThickness=4", "HPlateWidth=60", "HPlateEndDistance=30")
+                                     "HPlateThickness=4", "HPlateWidth=60", "HPlateEndDistance=30", "HPlateHoleDia=18")
+        Dim Made() As String = Built(Rule)
         Assert.Single(Only(Made, "plate role 'PackPlate' 160 x 60 x 4 at origin (3004.7, -80.0, 15.0)"))
         Assert.Single(Only(Made, "joins MET 17214 + plate PackPlate + L 100x75x8"))
         Assert.Single(Only(Made, "Angle L 100x75x8 from (3004.7, -35.0, -65.0) to (3004.7, -35.0, 95.0)"))
+        ' The plate's hole is 18 for the row's M16 bolts: a tolerance of 2.
+        Dim Countersunk As Bolt = Rule.ThisJoint.CreatedObjects.OfType(Of Bolt).Single(Function(Pattern) Pattern.BoltType = "CSK")
+        Assert.Equal(2.0, Countersunk.Holes.Values.Single().HoleTolerance)
+    End Sub
+
+    <Fact>
+    Public Sub CreateObjects_AutoformOut_LeavesTheRowsFlangeGaugeAsRead()
+        Build(Main, Side1, Side2, "AutoFormDirection=AutoformOut")
+        Assert.Equal(55.0, CleatMatch.CltGuageLineFlang)
     End Sub
 
     <Fact>
