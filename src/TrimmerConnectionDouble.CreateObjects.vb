@@ -182,7 +182,7 @@ Partial Public Class TrimmerConnectionDouble
             Dim Sec_Memb As StraightBeam
             Dim stringDir As String
 
-            CleatRole = ConstructRole(CleatModelRole, CType(203, eClassType), False)
+            CleatRole = ConstructRole(CleatModelRole, 203, False)
             TrimmerConnection.EnableBeamAttributes(CleatRole)
             BoltsArray = ThisJoint.CreateObjectsArray
 
@@ -195,7 +195,7 @@ Partial Public Class TrimmerConnectionDouble
             Coord = IInd_Secondary_Member.GetOuterCS(Ist_Secondary_Member, CornerEnd2)
             ' The role is rebuilt before the second CreatingObj call, so the two calls do not
             ' share one role object.
-            CleatRole = ConstructRole(CleatModelRole, CType(203, eClassType), False)
+            CleatRole = ConstructRole(CleatModelRole, 203, False)
             TrimmerConnection.EnableBeamAttributes(CleatRole)
             stringDir = "TWO"
             CreatingObj(Ist_Secondary_Member, IInd_Secondary_Member, CleatRole, SecMember, CornerEnd2, stringDir)

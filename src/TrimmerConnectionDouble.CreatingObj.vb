@@ -67,9 +67,9 @@ Partial Public Class TrimmerConnectionDouble
         If UseRCR = True Then UseLHS = False
         ' WebToBeam points along the member toward the connected end and starts from the
         ' opposite end's section centre.
-        Pnt = GeometryHelpers.CrossSectionCentre(SecondaryMember, 1)
-        Pnt1 = GeometryHelpers.CrossSectionCentre(SecondaryMember, 2)
-        SecondaryMember.getRefAxisWCS(6, PointBegin, Vect)
+        Pnt = GeometryHelpers.CrossSectionCentre(SecondaryMember, eBeamEnd.eBeamEnd_1)
+        Pnt1 = GeometryHelpers.CrossSectionCentre(SecondaryMember, eBeamEnd.eBeamEnd_2)
+        SecondaryMember.getRefAxisWCS(eProfRefAxis.eProfRefAxis_Web, PointBegin, Vect)
 
         Dim WebToBeam As Vector3d
         If tempEnd = eBeamEnd.eBeamEnd_1 Then
@@ -115,8 +115,8 @@ Partial Public Class TrimmerConnectionDouble
             Dim VectEndAx As Vector3d = New Vector3d()
             Dim tempVect As Vector3d = New Vector3d()
             Dim VectWebCSYAx As Vector3d = New Vector3d()
-            WebSecConIns = GeometryHelpers.CrossSectionCentre(SecondaryMember, 1)
-            WebSecConOut = GeometryHelpers.CrossSectionCentre(SecondaryMember, 2)
+            WebSecConIns = GeometryHelpers.CrossSectionCentre(SecondaryMember, eBeamEnd.eBeamEnd_1)
+            WebSecConOut = GeometryHelpers.CrossSectionCentre(SecondaryMember, eBeamEnd.eBeamEnd_2)
             If tempEnd = eBeamEnd.eBeamEnd_1 Then
                 VectEndAx = WebSecConIns.Subtract(WebSecConOut)
             Else
@@ -501,7 +501,7 @@ Partial Public Class TrimmerConnectionDouble
 
             Cleat1.Note = FormedEndOthers
             Cleat1.BeamOffsetX = 2
-            Cleat1.SetBeamRefAxis(6)
+            Cleat1.SetBeamRefAxis(eProfRefAxis.eProfRefAxis_Web)
             m_ResultObjects.Add(Cleat1)
             Dim Sec1CenterLine As Point3d
             Sec1CenterLine = New Point3d()
@@ -833,7 +833,7 @@ Partial Public Class TrimmerConnectionDouble
             End If
 
             CS3dCleatBeam.setFrom(CS3dSec)
-            Cleat.SetBeamRefAxis(6)
+            Cleat.SetBeamRefAxis(eProfRefAxis.eProfRefAxis_Web)
             m_ResultObjects.Add(Cleat)
         End If
 
