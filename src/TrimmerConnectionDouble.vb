@@ -228,7 +228,6 @@ Partial Public Class TrimmerConnectionDouble
                     WCPExist2 = False
                 End If
                 If Validations(m_Main_Member, m_Secondary_Member2, varStrVali, varStrMsg) Then
-                    'TS 5 Changes
                     If validation2(m_Main_Member, m_Secondary_Member1, m_Secondary_Member2, varStrMsg, varStrVali) = True Then
                         ' A member is added only after it passes every check, so a rejected pick
                         ' is never recorded.
