@@ -165,11 +165,10 @@ Partial Public Class TrimmerConnectionDouble
                 MoveFirst = False
             End If
 
-            Dim Coord As New DSCGEOMCOMLib.CS3d
             Dim CornerEnd1 As eBeamEnd
             Dim CornerEnd2 As eBeamEnd
             Dim CleatRole As Role
-            Coord = Main_Member.GetOuterCS(Ist_Secondary_Member, CornerEnd1)
+            Main_Member.GetOuterCS(Ist_Secondary_Member, CornerEnd1)
 
             '**********************************************************************************************
             'SLIDING HOLES ARE NOT APPROPRIATE FOR COMBINATION LOADING
@@ -180,25 +179,22 @@ Partial Public Class TrimmerConnectionDouble
 
 
             Dim Sec_Memb As StraightBeam
-            Dim stringDir As String
 
             CleatRole = ConstructRole(CleatModelRole, 203, False)
             TrimmerConnection.EnableBeamAttributes(CleatRole)
             BoltsArray = ThisJoint.CreateObjectsArray
 
-            stringDir = "ONE"
-            CreatingObj(Ist_Secondary_Member, Main_Member, CleatRole, Sec_Memb, CornerEnd1, stringDir)
+            CreatingObj(Ist_Secondary_Member, Main_Member, CleatRole, Sec_Memb, CornerEnd1, "ONE")
 
 
 
             Dim SecMember As StraightBeam
-            Coord = IInd_Secondary_Member.GetOuterCS(Ist_Secondary_Member, CornerEnd2)
+            IInd_Secondary_Member.GetOuterCS(Ist_Secondary_Member, CornerEnd2)
             ' The role is rebuilt before the second CreatingObj call, so the two calls do not
             ' share one role object.
             CleatRole = ConstructRole(CleatModelRole, 203, False)
             TrimmerConnection.EnableBeamAttributes(CleatRole)
-            stringDir = "TWO"
-            CreatingObj(Ist_Secondary_Member, IInd_Secondary_Member, CleatRole, SecMember, CornerEnd2, stringDir)
+            CreatingObj(Ist_Secondary_Member, IInd_Secondary_Member, CleatRole, SecMember, CornerEnd2, "TWO")
             '-----------------SAVE INPUT DATA----------------------------------------
 
             ThisJoint.CreatedObjects() = m_ResultObjects
@@ -249,10 +245,8 @@ Partial Public Class TrimmerConnectionDouble
                                Optional ByRef ErrorString As String = "") As Boolean
 
         Dim SecondaryMemberName As String
-        Dim MainMemberSection As String
 
         SecondaryMemberName = SecondaryMember.getProfType.getSectionName
-        MainMemberSection = SecondaryMember.getProfType.getSectionName
         If m_TCObject.MemberAvailability(SecondaryMember) = False Then
             ErrorMsgBoxCaption = DatabaseUtilities.GetGUIString(83563)
             ErrorString = DatabaseUtilities.GetGUIString(83039) & " " & SecondaryMemberName & " " & _

@@ -40,15 +40,12 @@ Partial Public Class TrimmerConnectionDouble
         End If
         Dim CS3dSec As CS3d
         Dim MemberEndCopy_1 As CS3d = New CS3d()
-        Dim CS3dWCP As CS3d = New CS3d()
         Dim CS3dPack As CS3d = New CS3d()
-        Dim CS3dCleatBeam As CS3d = New CS3d()
         Dim CS3dCleat As CS3d = New CS3d()
         Dim CS3dBolt As CS3d = New CS3d()
         Dim CS3dHSS As CS3d = New CS3d()
 
         Dim CleatRoleFE As Role
-        Dim CS3dYOutSections As CS3d = New CS3d()
         Dim OtherObj As CS3d = New CS3d()
         CS3dSec = SecondaryMember.GetOuterCS(MainMember, tempEnd)
         MemberEndCopy_1.setFrom(CS3dSec)
@@ -114,7 +111,6 @@ Partial Public Class TrimmerConnectionDouble
             Dim WebSecConOut As Point3d = New Point3d()
             Dim VectEndAx As Vector3d = New Vector3d()
             Dim tempVect As Vector3d = New Vector3d()
-            Dim VectWebCSYAx As Vector3d = New Vector3d()
             WebSecConIns = GeometryHelpers.CrossSectionCentre(SecondaryMember, eBeamEnd.eBeamEnd_1)
             WebSecConOut = GeometryHelpers.CrossSectionCentre(SecondaryMember, eBeamEnd.eBeamEnd_2)
             If tempEnd = eBeamEnd.eBeamEnd_1 Then
@@ -189,7 +185,6 @@ Partial Public Class TrimmerConnectionDouble
         ' and tab frames all start from this rotated frame.
         CS3dSec.RotateCSAroundZ(PI / 2)
         CS3dSec.RotateCSAroundX(PI)
-        CS3dWCP.setFrom(CS3dSec)
         CS3dPack.setFrom(CS3dSec)
         CS3dCleat.setFrom(CS3dSec)
         CS3dBolt.setFrom(CS3dSec)
@@ -546,7 +541,6 @@ Partial Public Class TrimmerConnectionDouble
             ptref = New Point3d()
             wVector = New Vector3d()
             uVector = New Vector3d()
-            Dim oVector As Vector3d = New Vector3d()
             ptTmp = GeometryHelpers.CrossSectionCentre(SecondaryMember, eBeamEnd.eBeamEnd_1)
             ptref = GeometryHelpers.CrossSectionCentre(SecondaryMember, eBeamEnd.eBeamEnd_2)
             If tempEnd = eBeamEnd.eBeamEnd_1 Then
@@ -559,7 +553,6 @@ Partial Public Class TrimmerConnectionDouble
             uVector.setFrom(SecondaryMember.getSysCSEnd.ZAxis)
             CS3dHSS.YAxis = uVector
             CS3dHSS.ZAxis = CS3dHSS.XAxis.CrossProduct(CS3dHSS.YAxis)
-            CS3dYOutSections.setFrom(CS3dHSS)
             Dim oPoint As Point3d = New Point3d()
             Dim oTempVect As Vector3d = New Vector3d()
             oPoint.setFrom(Extreme2)
@@ -772,8 +765,7 @@ Partial Public Class TrimmerConnectionDouble
                             Pnt1.Add(ThickShiftSec2)
                             ' The frame is turned a quarter turn before the cleat is made and
                             ' another quarter turn in the same direction after. CS3dSec
-                            ' therefore ends up half a turn from its start, and CS3dCleatBeam
-                            ' copies it in that state.
+                            ' therefore ends up half a turn from its start.
                             CS3dSec.RotateCSAroundX((PI / 2) * ShiftInOut)
                             Cleat = ThisJoint.CreateStraightBeam(ClassName, CleatSec, CleatRole, Pnt1, Pnt, CS3dSec)
                             CS3dSec.RotateCSAroundX((PI / 2) * ShiftInOut)
@@ -832,7 +824,6 @@ Partial Public Class TrimmerConnectionDouble
                 Cleat.MainPartPrefix = CleatPrefix
             End If
 
-            CS3dCleatBeam.setFrom(CS3dSec)
             Cleat.SetBeamRefAxis(eProfRefAxis.eProfRefAxis_Web)
             m_ResultObjects.Add(Cleat)
         End If
