@@ -103,12 +103,12 @@ Partial Public Class TrimmerConnectionDouble
 
             '-----------------------INITIALIZE VARIABLES----------------------------------
             m_InputObjects = ThisJoint.InputObjects
-            Dim Ist_Secondary_Member As StraightBeam                 'Secondary Member
             Dim Main_Member As StraightBeam                 'Main Member
+            Dim Ist_Secondary_Member As StraightBeam                 'Secondary Member
             Dim IInd_Secondary_Member As StraightBeam                 'Secondary Member
 
-            Ist_Secondary_Member = m_InputObjects(0)
-            Main_Member = m_InputObjects(1)
+            Main_Member = m_InputObjects(0)
+            Ist_Secondary_Member = m_InputObjects(1)
             IInd_Secondary_Member = m_InputObjects(2)
 
             Dim ClipAssemblyLib As New DSCODBCCOMLib.OdbcTable
@@ -133,17 +133,17 @@ Partial Public Class TrimmerConnectionDouble
                 Dim ptSec2Start As New Point3d
                 Dim vecSec1Start As New Vector3d
                 Dim vecSec2Start As New Vector3d
-                Dim CoordSec1 As CS3d
+                Dim CoordMain As CS3d
                 Dim VecToIntersectPlanes As New Vector3d
-                CoordSec1 = Ist_Secondary_Member.getSysCSEnd
-                VecToIntersectPlanes.setFrom(CoordSec1.XAxis)
+                CoordMain = Main_Member.getSysCSEnd
+                VecToIntersectPlanes.setFrom(CoordMain.XAxis)
 
-                Main_Member.getRefAxisWCS(eProfRefAxis.eProfRefAxis_Web, ptSec1Start, vecSec1Start)
+                Ist_Secondary_Member.getRefAxisWCS(eProfRefAxis.eProfRefAxis_Web, ptSec1Start, vecSec1Start)
                 IInd_Secondary_Member.getRefAxisWCS(eProfRefAxis.eProfRefAxis_Web, ptSec2Start, vecSec2Start)
 
                 Dim PnWebPrimary As New planeClass
-                ' This plane passes through the main member's web axis point, with its normal
-                ' along the first secondary member's X axis. The 0.1 tolerance decides whether the
+                ' This plane passes through the first secondary member's web axis point, with its
+                ' normal along the main member's X axis. The 0.1 tolerance decides whether the
                 ' second member's web lies in it.
                 PnWebPrimary.CreateFromPointAndNormal(ptSec1Start, VecToIntersectPlanes)
 
@@ -168,7 +168,7 @@ Partial Public Class TrimmerConnectionDouble
             Dim CornerEnd1 As eBeamEnd
             Dim CornerEnd2 As eBeamEnd
             Dim CleatRole As Role
-            Main_Member.GetOuterCS(Ist_Secondary_Member, CornerEnd1)
+            Ist_Secondary_Member.GetOuterCS(Main_Member, CornerEnd1)
 
             '**********************************************************************************************
             'SLIDING HOLES ARE NOT APPROPRIATE FOR COMBINATION LOADING
@@ -184,17 +184,17 @@ Partial Public Class TrimmerConnectionDouble
             TrimmerConnection.EnableBeamAttributes(CleatRole)
             BoltsArray = ThisJoint.CreateObjectsArray
 
-            CreatingObj(Ist_Secondary_Member, Main_Member, CleatRole, Sec_Memb, CornerEnd1, "ONE")
+            CreatingObj(Main_Member, Ist_Secondary_Member, CleatRole, Sec_Memb, CornerEnd1, "ONE")
 
 
 
             Dim SecMember As StraightBeam
-            IInd_Secondary_Member.GetOuterCS(Ist_Secondary_Member, CornerEnd2)
+            IInd_Secondary_Member.GetOuterCS(Main_Member, CornerEnd2)
             ' The role is rebuilt before the second CreatingObj call, so the two calls do not
             ' share one role object.
             CleatRole = ConstructRole(CleatModelRole, 203, False)
             TrimmerConnection.EnableBeamAttributes(CleatRole)
-            CreatingObj(Ist_Secondary_Member, IInd_Secondary_Member, CleatRole, SecMember, CornerEnd2, "TWO")
+            CreatingObj(Main_Member, IInd_Secondary_Member, CleatRole, SecMember, CornerEnd2, "TWO")
             '-----------------SAVE INPUT DATA----------------------------------------
 
             ThisJoint.CreatedObjects() = m_ResultObjects
