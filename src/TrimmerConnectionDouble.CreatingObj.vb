@@ -58,7 +58,7 @@ Partial Public Class TrimmerConnectionDouble
         Dim PointBegin As Point3d = New Point3d()
         Dim Vect As Vector3d = New Vector3d()
 
-        Dim TempVariable As Double
+        Dim PackThickness As Double
         ' RCR always turns off the countersunk option, whatever UseCSKBoltSec says.
         Dim UseLHS As Boolean = If(SEL = "ONE", UseCSKBoltSec, UseCSKBoltSec2)
         If UseRCR = True Then UseLHS = False
@@ -154,7 +154,7 @@ Partial Public Class TrimmerConnectionDouble
 
         Call CleatMatch.getCleat(MainMember, SecondaryMember, ChkBot)
 
-        TempVariable = CleatMatch.PPThickness
+        PackThickness = CleatMatch.PPThickness
         Dim CleatFlangGuageSv As Double
         CleatFlangGuageSv = CleatMatch.CltGuageLineFlang
         ' AutoformOut reduces the flange gauge by the web thickness. It is restored at the end
@@ -256,10 +256,10 @@ Partial Public Class TrimmerConnectionDouble
             UseUB = False
         End If
         ' With no matched pack section and a non-ULT member, a rectangular plate of
-        ' HPlateThickness is used. TempVariable then holds that thickness in place of
+        ' HPlateThickness is used. PackThickness then holds that thickness in place of
         ' PPThickness for every later offset.
         If CleatMatch.PlateName = "none" And UseUB = False Then
-            TempVariable = HPlateThickness
+            PackThickness = HPlateThickness
             PackPlateTabExist = True
         Else
             PackPlateTabExist = False
@@ -275,11 +275,11 @@ Partial Public Class TrimmerConnectionDouble
                 UpOffset = New Vector3d()
                 UpOffset.setFrom(SecCs.YAxis)
                 UpOffset.Normalize()
-                UpOffset.Multiply(TempVariable)
+                UpOffset.Multiply(PackThickness)
                 Pnt.Add(UpOffset)
                 Pnt1.Add(UpOffset)
             Else
-                Dim oRole4 As Role
+                Dim PackRole As Role
 
                 Dim VectPpThickN As Vector3d = New Vector3d()
                 Dim Pp1 As Point3d = New Point3d()
@@ -289,7 +289,7 @@ Partial Public Class TrimmerConnectionDouble
                 VectPpThickN.Normalize()
                 ' The cleat points move out by the pack thickness so the packing fits between
                 ' the web and the cleat.
-                VectPpThickN.Multiply(TempVariable)
+                VectPpThickN.Multiply(PackThickness)
                 Pnt.Add(VectPpThickN)
                 Pnt1.Add(VectPpThickN)
 
@@ -307,7 +307,7 @@ Partial Public Class TrimmerConnectionDouble
                 VectPpThickN.Normalize()
                 ' The offset is half the pack thickness plus the web thickness, so the plate
                 ' centreline lies beside the web. A 6 thick pack on an 8 web gives 3 + 8 = 11.
-                VectPpThickN.Multiply((TempVariable / 2) + CleatMatch.SecMemThick)
+                VectPpThickN.Multiply((PackThickness / 2) + CleatMatch.SecMemThick)
                 Pp2.Add(VectPpThickN)
                 Pp1.Add(VectPpThickN)
                 CS3dPack.setFrom(CS3dSec)
@@ -325,66 +325,66 @@ Partial Public Class TrimmerConnectionDouble
                     Dim NsPackPlateLength As Double
                     Dim NsPackPlateWidth As Double
                     Dim NsPackPlateThickness As Double
-                    Dim CS15dPack As CS3d
-                    CS15dPack = New CS3d()
-                    CS15dPack.setFrom(CS3dPack)
+                    Dim CS3dPlateOnNS As CS3d
+                    CS3dPlateOnNS = New CS3d()
+                    CS3dPlateOnNS.setFrom(CS3dPack)
                     ' The plate length is the gauge spacing plus an end distance at each end.
                     ' Gauges 30 and 100 with an end distance of 35 give 70 + 35 + 35 = 140.
                     NsPackPlateLength = (CleatMatch.GaugeLineWeb2 - CleatMatch.GaugeLineWeb1) + HPlateEndDistance + HPlateEndDistance
                     NsPackPlateWidth = HPlateWidth
-                    NsPackPlateThickness = TempVariable
+                    NsPackPlateThickness = PackThickness
 
-                    ' TempCol1 is the offset normal to the web for the packing plate. It
+                    ' PlateOffset is the offset normal to the web for the packing plate. It
                     ' starts at 0 or minus the pack thickness, depending on mirroring and the
                     ' end. At end 1, only the mirrored test applies. At end 2, the next block
                     ' reverses that choice.
-                    Dim TempCol1 As Double = 0
-                    If SecondaryMember.CrossSectionMirrored = True Then TempCol1 = -TempVariable
+                    Dim PlateOffset As Double = 0
+                    If SecondaryMember.CrossSectionMirrored = True Then PlateOffset = -PackThickness
 
                     If EndOnMainBeam <> eBeamEnd.eBeamEnd_1 Then
                         If SecondaryMember.CrossSectionMirrored = True Then
-                            TempCol1 = 0
+                            PlateOffset = 0
                         Else
-                            TempCol1 = -TempVariable
+                            PlateOffset = -PackThickness
                         End If
                     End If
 
                     ' The web thickness is added away from zero. With pack 6 and web 8, an
                     ' unmirrored end 1 gives +8 and an unmirrored end 2 gives -14; a mirrored
                     ' member gives the opposite.
-                    If TempCol1 = 0 Then
-                        TempCol1 = TempCol1 + CleatMatch.SecMemThick
+                    If PlateOffset = 0 Then
+                        PlateOffset = PlateOffset + CleatMatch.SecMemThick
 
                     Else
-                        TempCol1 = TempCol1 - CleatMatch.SecMemThick
+                        PlateOffset = PlateOffset - CleatMatch.SecMemThick
                     End If
 
                     If Move = True And MoveFirst = True And SEL = "ONE" And UseLHS = True Then
                         ' The move distance increases the offset's size but keeps its sign, so
                         ' the plate moves further out on whichever side it already sits.
-                        If TempCol1 > 0 Then
-                            TempCol1 = TempCol1 + MoveDist
+                        If PlateOffset > 0 Then
+                            PlateOffset = PlateOffset + MoveDist
                         Else
-                            TempCol1 = TempCol1 - MoveDist
+                            PlateOffset = PlateOffset - MoveDist
                         End If
                     End If
                     If Move = True And MoveSecon = True And SEL = "TWO" And UseLHS = True Then
-                        If TempCol1 > 0 Then
-                            TempCol1 = TempCol1 + MoveDist
+                        If PlateOffset > 0 Then
+                            PlateOffset = PlateOffset + MoveDist
                         Else
-                            TempCol1 = TempCol1 - MoveDist
+                            PlateOffset = PlateOffset - MoveDist
                         End If
                     End If
                     Dim ShiftTo As Vector3d = New Vector3d()
                     ' The X shift is -(GaugeLineWeb1 + GaugeLineWeb2)/2, the midpoint between
                     ' the two web gauges. Gauges 30 and 100 give -65.
-                    ShiftTo.Create((-CleatMatch.GaugeLineWeb2 + ((CleatMatch.GaugeLineWeb2 - CleatMatch.GaugeLineWeb1) / 2)), CleatMatch.CltGuageLineWeb, TempCol1)
-                    CS15dPack.TranslateCS(ShiftTo)
+                    ShiftTo.Create((-CleatMatch.GaugeLineWeb2 + ((CleatMatch.GaugeLineWeb2 - CleatMatch.GaugeLineWeb1) / 2)), CleatMatch.CltGuageLineWeb, PlateOffset)
+                    CS3dPlateOnNS.TranslateCS(ShiftTo)
                     constuctPackOnNS = ConstructionHelpers.ConstructRole(NSPackPlateModelRole, eClassType.eClsTypePlate, False)
                     constuctPackOnNS.Attribute(eAttributeCodes.eWithFinishingLine) = 1
                     constuctPackOnNS.Attribute(eAttributeCodes.eWithFix3d) = 1
                     constuctPackOnNS.Attribute(eAttributeCodes.eWithFunctionalArea) = 1
-                    PlateOnNS = ThisJoint.CreatePlateRectangular(constuctPackOnNS, NsPackPlateLength, NsPackPlateWidth, NsPackPlateThickness, CS15dPack)
+                    PlateOnNS = ThisJoint.CreatePlateRectangular(constuctPackOnNS, NsPackPlateLength, NsPackPlateWidth, NsPackPlateThickness, CS3dPlateOnNS)
                     PlateOnNS.Material = NSPackPlateMaterial
                     PlateOnNS.Coating = NSPackPlateCoating
                     PlateOnNS.Denotation = NSPackPlateName
@@ -398,8 +398,8 @@ Partial Public Class TrimmerConnectionDouble
                     m_ResultObjects.Add(PlateOnNS)
                 Else
 
-                    oRole4 = ConstructionHelpers.ConstructRole(PackPlateModelRole, eClassType.eClsTypeStraightBeam, False)
-                    EnableBeamAttributes(oRole4)
+                    PackRole = ConstructionHelpers.ConstructRole(PackPlateModelRole, eClassType.eClsTypeStraightBeam, False)
+                    EnableBeamAttributes(PackRole)
 
                     If Move = True And MoveFirst = True And SEL = "ONE" And UseLHS = True Then
                         Dim MoveVec As Vector3d = New Vector3d()
@@ -418,7 +418,7 @@ Partial Public Class TrimmerConnectionDouble
                         Pp2.Add(MoveVec)
                     End If
 
-                    PPPlate2 = ThisJoint.CreateStraightBeam(CleatMatch.PlateClassName, CleatMatch.PlateName, oRole4, Pp1, Pp2, CS3dPack)
+                    PPPlate2 = ThisJoint.CreateStraightBeam(CleatMatch.PlateClassName, CleatMatch.PlateName, PackRole, Pp1, Pp2, CS3dPack)
                     PPPlate2.Material = PackPlateMaterial
                     PPPlate2.Coating = PackPlateCoating
                     PPPlate2.Denotation = PackPlateName
@@ -914,10 +914,10 @@ Partial Public Class TrimmerConnectionDouble
                 If BoltInvertSec2 = True And SEL = "TWO" And UseLHS = False Then CS3dBolt.RotateCSAroundZ(PI)
                 CS3dBolt.RotateCSAroundY(PI / 2)
                 CS3dBolt.RotateCSAroundX(PI / 2)
-                Dim CleatRole1 As Role
+                Dim BoltRoleSec As Role
 
-                CleatRole1 = ConstructionHelpers.ConstructRole(BoltModelRole, eClassType.eClsTypeBolt, False)
-                EnableBoltAttributes(CleatRole1)
+                BoltRoleSec = ConstructionHelpers.ConstructRole(BoltModelRole, eClassType.eClsTypeBolt, False)
+                EnableBoltAttributes(BoltRoleSec)
 
                 Dim VectOnWeb1 As Vector3d
                 VectOnWeb1 = New Vector3d()
@@ -943,7 +943,7 @@ Partial Public Class TrimmerConnectionDouble
                 Dim Bolt As Bolt
                 ' Two bolts in a single column, spaced at the web gauge difference, e.g. 100 -
                 ' 30 = 70.
-                Bolt = ThisJoint.CreateBoltInfinitMid(CleatRole1, BoltGrade, BoltTypeSec, 0, ((CleatMatch.GaugeLineWeb2 - CleatMatch.GaugeLineWeb1)), 1, 2, CleatMatch.BoltFlangeDia, CS3dBolt)
+                Bolt = ThisJoint.CreateBoltInfinitMid(BoltRoleSec, BoltGrade, BoltTypeSec, 0, ((CleatMatch.GaugeLineWeb2 - CleatMatch.GaugeLineWeb1)), 1, 2, CleatMatch.BoltFlangeDia, CS3dBolt)
                 Bolt.BoltSet = BoltAssembly
                 Bolt.Coating = BoltCoating
                 Bolt.AssemblyLocation = 0
@@ -1028,10 +1028,10 @@ Partial Public Class TrimmerConnectionDouble
                 If SecondaryMember.CrossSectionMirrored = True Then CS3dCleat.RotateCSAroundY(PI)
                 If tempEnd <> eBeamEnd.eBeamEnd_1 Then CS3dCleat.RotateCSAroundY(PI)
                 If AutoFormDirection = "AutoformOut" Then CS3dCleat.RotateCSAroundY(PI)
-                Dim SecondryRole As Role
+                Dim BoltRoleMain As Role
                 Dim Bolt2 As Bolt
-                SecondryRole = ConstructionHelpers.ConstructRole(BoltModelRole, eClassType.eClsTypeBolt, False)
-                EnableBoltAttributes(SecondryRole)
+                BoltRoleMain = ConstructionHelpers.ConstructRole(BoltModelRole, eClassType.eClsTypeBolt, False)
+                EnableBoltAttributes(BoltRoleMain)
                 Dim VectOnWeb2 As Vector3d
                 VectOnWeb2 = New Vector3d()
                 Dim FixingBoltDistance As Double = 0
@@ -1040,7 +1040,7 @@ Partial Public Class TrimmerConnectionDouble
 
                 ' The bolt X offset is flange gauge plus web thickness, plus pack thickness
                 ' when packed, plus any second-member move. For example, 55 + 8 + 6 + 0 = 69.
-                If UseLHS = True And WCPExist = False Then VectOnWeb2.Create(CleatMatch.CltGuageLineFlang + CleatMatch.SecMemThick + TempVariable + (FixingBoltDistance), (-CleatMatch.GaugeLineWeb2 + ((CleatMatch.GaugeLineWeb2 - CleatMatch.GaugeLineWeb1) / 2)), 0.0) Else VectOnWeb2.Create(CleatMatch.CltGuageLineFlang + CleatMatch.SecMemThick + (FixingBoltDistance), (-CleatMatch.GaugeLineWeb2 + ((CleatMatch.GaugeLineWeb2 - CleatMatch.GaugeLineWeb1) / 2)), 0.0)
+                If UseLHS = True And WCPExist = False Then VectOnWeb2.Create(CleatMatch.CltGuageLineFlang + CleatMatch.SecMemThick + PackThickness + (FixingBoltDistance), (-CleatMatch.GaugeLineWeb2 + ((CleatMatch.GaugeLineWeb2 - CleatMatch.GaugeLineWeb1) / 2)), 0.0) Else VectOnWeb2.Create(CleatMatch.CltGuageLineFlang + CleatMatch.SecMemThick + (FixingBoltDistance), (-CleatMatch.GaugeLineWeb2 + ((CleatMatch.GaugeLineWeb2 - CleatMatch.GaugeLineWeb1) / 2)), 0.0)
                 CS3dCleat.TranslateCS(VectOnWeb2)
                 If SwapCleatSide = True Then
                     ' Swapping the side moves the bolts back by twice the flange gauge plus
@@ -1059,11 +1059,11 @@ Partial Public Class TrimmerConnectionDouble
                 If tempEnd <> eBeamEnd.eBeamEnd_1 Then CS3dCleat.RotateCSAroundY(PI)
                 If AutoFormDirection = "AutoformOut" Then CS3dCleat.RotateCSAroundY(PI)
                 If StandardCleat = True OrElse HotRolledExist = False Then
-                    Bolt2 = ThisJoint.CreateBoltInfinitMid(SecondryRole, BoltGrade, BoltType, 0, ((CleatMatch.GaugeLineWeb2 - CleatMatch.GaugeLineWeb1)), 1, 2, CleatMatch.BoltFlangeDia, CS3dCleat)
+                    Bolt2 = ThisJoint.CreateBoltInfinitMid(BoltRoleMain, BoltGrade, BoltType, 0, ((CleatMatch.GaugeLineWeb2 - CleatMatch.GaugeLineWeb1)), 1, 2, CleatMatch.BoltFlangeDia, CS3dCleat)
                 Else
                     ' Hot-rolled non-standard cleats use FixingBoltCentres as the bolt pitch,
                     ' matching the cleat length set from the same value above.
-                    Bolt2 = ThisJoint.CreateBoltInfinitMid(SecondryRole, BoltGrade, BoltType, 0, (FixingBoltCentres), 1, 2, CleatMatch.BoltFlangeDia, CS3dCleat)
+                    Bolt2 = ThisJoint.CreateBoltInfinitMid(BoltRoleMain, BoltGrade, BoltType, 0, (FixingBoltCentres), 1, 2, CleatMatch.BoltFlangeDia, CS3dCleat)
 
                 End If
 
