@@ -111,16 +111,16 @@ Partial Public Class TrimmerConnectionDouble
             Ist_Secondary_Member = m_InputObjects(1)
             IInd_Secondary_Member = m_InputObjects(2)
 
-            Dim ClipAssemblyLib As New DSCODBCCOMLib.OdbcTable
+            Dim Profiles As New DSCODBCCOMLib.OdbcTable
             ' Rows are matched on column 2 against the section name, and column 4 is read as the
             ' thickness.
-            ClipAssemblyLib.SetCurrent("AstorRules.UK_SPT_ColdRolled_Profiles")
-            ClipAssemblyLib.AddSearchCriteria(2, SecMember1Name)
-            ClipAssemblyLib.Search()
-            thick1 = ClipAssemblyLib.GetAt(4)
-            ClipAssemblyLib.AddSearchCriteria (2,SecMember2Name)
-            ClipAssemblyLib.Search()
-            thick2 = ClipAssemblyLib.GetAt(4)
+            Profiles.SetCurrent("AstorRules.UK_SPT_ColdRolled_Profiles")
+            Profiles.AddSearchCriteria(2, SecMember1Name)
+            Profiles.Search()
+            thick1 = Profiles.GetAt(4)
+            Profiles.AddSearchCriteria (2,SecMember2Name)
+            Profiles.Search()
+            thick2 = Profiles.GetAt(4)
 
             ' Equal thicknesses need no offset. Otherwise, for example, 2.5 and 1.8 give a
             ' MoveDist of 0.7, but only when the second member's web point lies on the plane
